@@ -16,7 +16,6 @@ Public Class ComEnc
     End Sub
     Public Function Encrypt(ByVal clearText As String, ByVal Password As String) As String
         Dim clearBytes() As Byte = Encoding.Unicode.GetBytes(clearText)
-        ' Placeholder salt
         Dim pdb As New PasswordDeriveBytes(Password, _
             New Byte() {&H0, &H0, &H0, &H0, &H0, _
             &H0, &H0, &H0, &H0, &H0, &H0, _
